@@ -827,7 +827,7 @@ Public Class Honorartafel
     Public Property HonorarzeilenAHOi As List(Of Honorarzeile) 'Honorarzeilen AHO aus Dienstvertrag
         Set(value As List(Of Honorarzeile))
 
-            mHonorarzeilenAHOh = value
+            mHonorarzeilenAHOi = value
 
         End Set
         Get
@@ -841,11 +841,11 @@ Public Class Honorartafel
     Public Property HonorarzeilenAHOh As List(Of Honorarzeile) 'Honorarzeilen AHO aus Dienstvertrag
         Set(value As List(Of Honorarzeile))
 
-            mHonorarzeilenAHOi = value
+            mHonorarzeilenAHOh = value
 
         End Set
         Get
-            Return mHonorarzeilenAHOi
+            Return mHonorarzeilenAHOh
         End Get
     End Property
 #End Region

@@ -353,7 +353,7 @@ Public Class Protection
     Private mLastRun As DateTime
     Private mIsTrialPeriod As Boolean
     Private mActivationKey As String
-    Private ReadOnly IdWebP As New Norsavik
+    Private ReadOnly IdWebP As New hoaixla.LicenseManager
 
     Private Const MyValidationFactor As Double = 3.745
 
