@@ -9,7 +9,7 @@ Imports Microsoft.Win32
 ''' </summary>
 Public Class FrmTrialversion
     Private ReadOnly MyProtection As New Protection()
-    Public IdWebP As New norsavik.Norsavik
+    Public IdWebP As New hoaixla.LicenseManager
     Public StartWithProxyTab As Boolean = False
 
     Public Sub New()
