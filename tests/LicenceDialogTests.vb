@@ -11,18 +11,11 @@ Public Class LicenceDialogTests
 
     Private Sub Oeffne(Optional ProxyTab As Boolean = False)
         Dialog = New addinliz.FrmTrialversion With {.StartWithProxyTab = ProxyTab}
-        Texts = Boxes.Answer(
-            Sub()
-                Dialog.Show()
-                Dim Ende = Now.AddMilliseconds(500)
-                Do While Now < Ende
-                    Application.DoEvents()
-                Loop
-            End Sub)
+        Texts = Zeige(Dialog)
     End Sub
 
     Private Function Ctl(Of T As Control)(Name As String) As T
-        Return DirectCast(Dialog.Controls.Find(Name, True).Single(), T)
+        Return Boxes.Ctl(Of T)(Dialog, Name)
     End Function
 
     Private ReadOnly Property Schluessel As String
@@ -107,6 +100,11 @@ Public Class LicenceDialogTests
         Ctl(Of TextBox)("txtProxyPassword").Text = "geheim"
         Ctl(Of Button)("BtnProxy").PerformClick()
         Assert.Equal(1, Ctl(Of Button)("BtnProxy").ImageIndex)
+        Assert.Equal(1, Ctl(Of TabPage)("TabPage2").ImageIndex)
+        IO.File.Delete(Sandbox.SettingsFile)
+        ' Leaving the proxy tab with its OK button saves the settings.
+        HaltOffen(Dialog)
+        Ctl(Of Button)("Cancel_Button").PerformClick()
         Assert.DoesNotContain("geheim", IO.File.ReadAllText(Sandbox.SettingsFile))
         Ctl(Of CheckBox)("chkProxyserver").Checked = False
         Assert.False(Ctl(Of TextBox)("txtProxyPassword").Enabled)

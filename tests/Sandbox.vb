@@ -36,7 +36,30 @@ Public Class Sandbox
         Keys.Add(Tuple.Create(Root, Path, Values))
     End Sub
 
+    ''' <summary>
+    ''' Mono keeps a registry key's values in memory for each path until its last handle is closed,
+    ''' and writes changes out later. This writes them out and forgets them, as a program's exit and
+    ''' a new process would, so that the next read sees what another program wrote.
+    ''' </summary>
+    Public Shared Sub NeuerProzess()
+        Dim Handler = GetType(Object).Assembly.GetType("Microsoft.Win32.KeyHandler")
+        Dim Flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static
+        Dim Offen = DirectCast(Handler.GetField("dir_to_handler", Flags).GetValue(Nothing), Hashtable)
+        Dim Schluessel = DirectCast(Handler.GetField("key_to_handler", Flags).GetValue(Nothing), Hashtable)
+        For Each Key In Offen.Values
+            Handler.GetMethod("Flush").Invoke(Key, Nothing)
+        Next
+        ' The base keys stay: their handles live as long as the process.
+        For Each Key In Schluessel.Keys.Cast(Of RegistryKey).Where(Function(k) k.Name.Contains("")).ToList()
+            Schluessel.Remove(Key)
+        Next
+        For Each Pfad In Offen.Keys.Cast(Of Object).Where(Function(p) Not Schluessel.ContainsValue(Offen(p))).ToList()
+            Offen.Remove(Pfad)
+        Next
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
+        NeuerProzess()
         For Each Saved In Keys
             Saved.Item1.DeleteSubKeyTree(Saved.Item2, False)
             If Saved.Item3 IsNot Nothing Then
@@ -76,5 +99,31 @@ Public Module Boxes
         End Using
         Return Texts
     End Function
+
+    ''' <summary>
+    ''' Shows a form as its program does and lets its Load and Shown handlers run; returns the texts
+    ''' of the message boxes they showed.
+    ''' </summary>
+    Public Function Zeige(Form As Form) As List(Of String)
+        Return Answer(
+            Sub()
+                Form.Show()
+                Dim Ende = Now.AddMilliseconds(500)
+                Do While Now < Ende
+                    Application.DoEvents()
+                Loop
+            End Sub)
+    End Function
+
+    Public Function Ctl(Of T As Control)(Form As Form, Name As String) As T
+        Return DirectCast(Form.Controls.Find(Name, True).Single(), T)
+    End Function
+
+    ''' <summary>
+    ''' Closing either program's form ends the process, so a test keeps its forms open.
+    ''' </summary>
+    Public Sub HaltOffen(Form As Form)
+        AddHandler Form.FormClosing, Sub(sender, e) e.Cancel = True
+    End Sub
 
 End Module
