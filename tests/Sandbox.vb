@@ -45,17 +45,11 @@ Public Class Sandbox
         Dim Handler = GetType(Object).Assembly.GetType("Microsoft.Win32.KeyHandler")
         Dim Flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static
         Dim Offen = DirectCast(Handler.GetField("dir_to_handler", Flags).GetValue(Nothing), Hashtable)
-        Dim Schluessel = DirectCast(Handler.GetField("key_to_handler", Flags).GetValue(Nothing), Hashtable)
         For Each Key In Offen.Values
             Handler.GetMethod("Flush").Invoke(Key, Nothing)
         Next
-        ' The base keys stay: their handles live as long as the process.
-        For Each Key In Schluessel.Keys.Cast(Of RegistryKey).Where(Function(k) k.Name.Contains("")).ToList()
-            Schluessel.Remove(Key)
-        Next
-        For Each Pfad In Offen.Keys.Cast(Of Object).Where(Function(p) Not Schluessel.ContainsValue(Offen(p))).ToList()
-            Offen.Remove(Pfad)
-        Next
+        Offen.Clear()
+        DirectCast(Handler.GetField("key_to_handler", Flags).GetValue(Nothing), Hashtable).Clear()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
