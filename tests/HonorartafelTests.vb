@@ -93,12 +93,18 @@ Public Class HonorartafelTests
         Return Werte.Select(Function(w, i) New Leistungsphase("LP " & (i + 1), w, w)).ToList()
     End Function
 
-    <Fact>
-    Public Sub Phases_WeightTheFee()
+    ' Nine phases of the building profile, zone I, input on the first row: Grundhonorar 3,000.
+    Private Shared Function Tafel2013MitPhasen() As Honorartafel
         Dim Tafel = Tafel2013()
         Tafel.Leistungsphasen = Phasen(2, 7, 15, 3, 25, 10, 4, 32, 2)
         Tafel.Zone = 0
         Tafel.Eingangsangabe = 25000
+        Return Tafel
+    End Function
+
+    <Fact>
+    Public Sub Phases_WeightTheFee()
+        Dim Tafel = Tafel2013MitPhasen()
         Tafel.Leistungsphasen(7).Bewertung = 20
         Assert.Equal(88.0, Tafel.Gesamtbewertung)
         Assert.Equal(Tafel.Gesamtbewertung, Tafel.LeistungsphasenGesamtbewertung)
@@ -141,10 +147,7 @@ Public Class HonorartafelTests
 
     <Fact>
     Public Sub Surcharges_ConversionAndRepetitionChangeTheFee()
-        Dim Tafel = Tafel2013()
-        Tafel.Leistungsphasen = Phasen(2, 7, 15, 3, 25, 10, 4, 32, 2)
-        Tafel.Zone = 0
-        Tafel.Eingangsangabe = 25000
+        Dim Tafel = Tafel2013MitPhasen()
         Tafel.Umbau = True
         Tafel.UmbauUser = 0.2
         Tafel.Wiederholungen = True
