@@ -176,17 +176,25 @@ Public Class HonorartafelTests
 
     <Fact>
     Public Sub OlderEditions_ComputeInDM_AndShowEuroOnRequest()
-        Dim Tafel As New Honorartafel With {.AusgabeGewaehlt = 4, .Tafelindex = 1, .Zone = 0}
-        Tafel.Honorarzeilen1991 = Zeilen(1.95583)
-        Tafel.Eingangsangabe = 30000
-        Assert.Equal(" DM", Tafel.Waehrung)
-        Assert.Equal(3500 * 1.95583, Tafel.Grundhonorar, 6)
-        Tafel.EuroStattDM = True
-        Assert.Equal(30000 / 1.95583, Tafel.Eingangsangabe, 6)
-        Assert.Equal(" EUR", Tafel.Waehrung)
-        Assert.Equal(3500.0, Tafel.Grundhonorar, 6)
-        Tafel.EuroStattDM = False
-        Assert.Equal(30000.0, Tafel.Eingangsangabe, 6)
+        ' The limit flags compare the input in DM too, so an input inside the table in euro
+        ' takes no zero point and one beyond the last DM row is reported.
+        For Each Ausgabe As Short In {4S, 5S}
+            Dim Tafel As New Honorartafel With {.AusgabeGewaehlt = Ausgabe, .Tafelindex = 1, .Zone = 0, .InterPolAufNull = True}
+            Tafel.Honorarzeilen1991 = Zeilen(1.95583)
+            Tafel.Honorarzeilen1996 = Zeilen(1.95583)
+            Tafel.Eingangsangabe = 30000
+            Assert.Equal(" DM", Tafel.Waehrung)
+            Assert.Equal(3500 * 1.95583, Tafel.Grundhonorar, 6)
+            Tafel.EuroStattDM = True
+            Assert.Equal(30000 / 1.95583, Tafel.Eingangsangabe, 6)
+            Assert.Equal(" EUR", Tafel.Waehrung)
+            Assert.False(Tafel.HOAIUnterschritten)
+            Assert.Equal(3500.0, Tafel.Grundhonorar, 6)
+            Tafel.Eingangsangabe = 60000 / 1.95583
+            Assert.True(Tafel.HOAIUeberschritten)
+            Tafel.EuroStattDM = False
+            Assert.Equal(60000.0, Tafel.Eingangsangabe, 6)
+        Next
 
         ' Tables 3 to 9 are not money: the input stays as it is.
         Dim Flaeche As New Honorartafel With {.AusgabeGewaehlt = 5, .Tafelindex = 4, .Honorarzeilen1996 = Zeilen()}
@@ -294,6 +302,14 @@ Public Class HonorartafelTests
         Tafel.InterPolAufNull = True
         Assert.Equal(3000 * 20000 / 25000.0, Tafel.HonorarMindestsatz, 6)
         Assert.Equal(3500 * 20000 / 25000.0, Tafel.HonorarHoechstsatz, 6)
+        ' 1 chooses the default table as 0 does.
+        Tafel.Honorarzeilen2009 = Zeilen()
+        Tafel.Honorarzeilen2002 = Zeilen()
+        For Each Ausgabe As Short In {8S, 7S, 6S}
+            Tafel.AusgabeGewaehlt = Ausgabe
+            Tafel.FortschreibungGewaehlt = 1
+            Assert.Equal(3000 * 20000 / 25000.0, Tafel.HonorarMindestsatz, 6)
+        Next
     End Sub
 
 End Class

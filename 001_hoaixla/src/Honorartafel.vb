@@ -2667,14 +2667,12 @@ Public Class Honorartafel
                     Select Case FortschreibungGewaehlt
                         ' Eingangsangabe resets FortschreibungGewaehlt to 0, so this branch is the
                         ' one reached after a new input unless a table set is chosen afterwards.
-                        Case 0
+                        Case 0, 1
                             If (HOAIUnterschritten And InterPolAufNull) Then
                                 Return 0
                             Else
                                 Return Honorarzeilen2013(ObererZeilenIndex).Spalte0
                             End If
-                        Case 1
-                            Return Honorarzeilen2013(ObererZeilenIndex).Spalte0
                         Case 2
                             Return Honorarzeilen2013RifT(ObererZeilenIndex).Spalte0
                         Case 3
@@ -2693,14 +2691,12 @@ Public Class Honorartafel
 
                 Case 7
                     Select Case FortschreibungGewaehlt
-                        Case 0
+                        Case 0, 1
                             If (HOAIUnterschritten And InterPolAufNull) Then
                                 Return 0
                             Else
                                 Return Honorarzeilen2009(ObererZeilenIndex).Spalte0
                             End If
-                        Case 1
-                            Return Honorarzeilen2009(ObererZeilenIndex).Spalte0
                         Case 2
                             Return Honorarzeilen2009RifT(ObererZeilenIndex).Spalte0
                         Case 3
@@ -2714,17 +2710,13 @@ Public Class Honorartafel
 
                 Case 6
                     Select Case FortschreibungGewaehlt
-                        Case 0
+                        Case 0, 1
 
                             If (HOAIUnterschritten And InterPolAufNull) Then
                                 Return 0
                             Else
                                 Return Honorarzeilen2002(ObererZeilenIndex).Spalte0
                             End If
-
-                        Case 1
-
-                            Return Honorarzeilen2002(ObererZeilenIndex).Spalte0
 
                         Case 2
 
@@ -3098,13 +3090,13 @@ Public Class Honorartafel
                             Return False
                         End If
                     Case 5
-                        If Eingangsangabe < Honorarzeilen1996(0).Spalte0 Then
+                        If If(EuroStattDM, EingangsAngabeWaehrung, Eingangsangabe) < Honorarzeilen1996(0).Spalte0 Then
                             Return True
                         Else
                             Return False
                         End If
                     Case 4
-                        If Eingangsangabe < Honorarzeilen1991(0).Spalte0 Then
+                        If If(EuroStattDM, EingangsAngabeWaehrung, Eingangsangabe) < Honorarzeilen1991(0).Spalte0 Then
                             Return True
                         Else
                             Return False
@@ -3145,13 +3137,13 @@ Public Class Honorartafel
                             Return False
                         End If
                     Case 5
-                        If Eingangsangabe > Honorarzeilen1996(Honorarzeilen1996.Count - 1).Spalte0 Then
+                        If If(EuroStattDM, EingangsAngabeWaehrung, Eingangsangabe) > Honorarzeilen1996(Honorarzeilen1996.Count - 1).Spalte0 Then
                             Return True
                         Else
                             Return False
                         End If
                     Case 4
-                        If Eingangsangabe > Honorarzeilen1991(Honorarzeilen1991.Count - 1).Spalte0 Then
+                        If If(EuroStattDM, EingangsAngabeWaehrung, Eingangsangabe) > Honorarzeilen1991(Honorarzeilen1991.Count - 1).Spalte0 Then
                             Return True
                         Else
                             Return False
