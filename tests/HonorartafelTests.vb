@@ -78,15 +78,21 @@ Public Class HonorartafelTests
 
     <Fact>
     Public Sub Zone_InvalidOrBeyondTheTable_IsReported()
+        ' The zone is cleared after the message.
         Dim Tafel = Tafel2013(3)
         Tafel.ShowMessages = True
-        Dim Texts = Boxes.Answer(Sub() Assert.Throws(Of InvalidCastException)(Sub() Tafel.ZoneXLA = "IV"))
+        Tafel.ZoneXLA = "III"
+        Dim Texts = Boxes.Answer(Sub() Tafel.ZoneXLA = "IV")
         Assert.Contains("Honorarzonen 1-3", Texts.Single())
-        Texts = Boxes.Answer(Sub() Assert.Throws(Of InvalidCastException)(Sub() Tafel.ZoneXLA = "x"))
+        Assert.Equal(0S, Tafel.Zone)
+        Tafel.ZoneXLA = "III"
+        Texts = Boxes.Answer(Sub() Tafel.ZoneXLA = "x")
         Assert.Contains("ungültig", Texts.First())
-        Dim Alt As New Honorartafel With {.AusgabeGewaehlt = 5, .ShowMessages = True}
-        Texts = Boxes.Answer(Sub() Assert.Throws(Of InvalidCastException)(Sub() Alt.ZoneXLA = "II"))
+        Assert.Equal(0S, Tafel.Zone)
+        Dim Alt As New Honorartafel With {.AusgabeGewaehlt = 5, .ShowMessages = True, .Zone = 1}
+        Texts = Boxes.Answer(Sub() Alt.ZoneXLA = "II")
         Assert.Contains("Normalstufe", Texts.Single())
+        Assert.Equal(0S, Alt.Zone)
     End Sub
 
     Private Shared Function Phasen(ParamArray Werte As Double()) As List(Of Leistungsphase)
@@ -278,17 +284,24 @@ Public Class HonorartafelTests
         Assert.True(Tafel.HOAIUeberschritten)
         Tafel.Eingangsangabe = 20000
         Assert.True(Tafel.HOAIUnterschritten)
+        ' A rejected input is cleared, and the fee with it.
         Tafel.CheckLimits = 1
         Tafel.ShowMessages = True
-        Dim Texts = Boxes.Answer(Sub() Assert.Throws(Of InvalidCastException)(Sub() Tafel.Eingangsangabe = 60000))
+        Dim Texts = Boxes.Answer(Sub() Tafel.Eingangsangabe = 60000)
         Assert.Contains("außerhalb", Texts.Single())
+        Assert.Equal(0.0, Tafel.Eingangsangabe)
+        Assert.Equal(0.0, Tafel.Grundhonorar)
         Tafel.ShowMessages = False
         Tafel.CheckLimits = 2
         Tafel.Eingangsangabe = 60000
-        Assert.Throws(Of InvalidCastException)(Sub() Tafel.Eingangsangabe = 20000)
+        Assert.Equal(60000.0, Tafel.Eingangsangabe)
+        Tafel.Eingangsangabe = 20000
+        Assert.Equal(0.0, Tafel.Eingangsangabe)
         Tafel.CheckLimits = 3
         Tafel.Eingangsangabe = 20000
-        Assert.Throws(Of InvalidCastException)(Sub() Tafel.Eingangsangabe = 60000)
+        Assert.Equal(20000.0, Tafel.Eingangsangabe)
+        Tafel.Eingangsangabe = 60000
+        Assert.Equal(0.0, Tafel.Eingangsangabe)
         Tafel.Eingangsangabe = 50000
         Assert.False(Tafel.HOAIUeberschritten)
     End Sub

@@ -130,7 +130,7 @@ Public Class LicenceDialogTests
         Ctl(Of TextBox)("txtProxyPort").Text = ""
         Ctl(Of Button)("BtnProxy").PerformClick()
         Assert.False(Dialog.IdWebP.XlaUseProxy)
-        Assert.Equal(8080S, Dialog.IdWebP.XlaPort)
+        Assert.Equal(8080, Dialog.IdWebP.XlaPort)
         Ctl(Of TextBox)("txtProxyPort").Text = "3128"
         Ctl(Of TextBox)("txtProxyIP").Text = " "
         Ctl(Of Button)("BtnProxy").PerformClick()

@@ -1216,7 +1216,7 @@ Public Class Honorartafel
                         If ShowMessages Then
                             MsgBox("Die Angegebene Honorarzone ist ungültig." & vbCrLf & "Geben Sie bitte N für Normalstufe oder S für Schwierigkeitsstufe an", MsgBoxStyle.Exclamation, "HOAI-HonorarXLAM")
                         End If
-                        Zone = ""
+                        Zone = Nothing
                 End Select
             Else ' Für HOAI 2009 die Zonen 1 bis x abfragen
 
@@ -1235,7 +1235,7 @@ Public Class Honorartafel
                         If ShowMessages Then
                             MsgBox("Die Angegebene Honorarzone ist ungültig." & vbCrLf & "Für die angegebene Honorartafel sind die Honorarzonen 1-" & Zonen.Count & " möglich", MsgBoxStyle.Exclamation, "HOAI-HonorarXLAM")
                         End If
-                        Zone = ""
+                        Zone = Nothing
                 End Select
                 ' Catches zones the parser accepts but the table lacks. For example, "V" gives
                 ' zone 4, while a table with three zones ends at index 2.
@@ -1243,7 +1243,7 @@ Public Class Honorartafel
                     If ShowMessages Then
                         MsgBox("Die Angegebene Honorarzone ist ungültig." & vbCrLf & "Für die angegebene Honorartafel sind die Honorarzonen 1-" & Zonen.Count & " möglich", MsgBoxStyle.Exclamation, "HOAI-HonorarXLAM")
                     End If
-                    Zone = ""
+                    Zone = Nothing
                 End If
             End If
 
@@ -2082,7 +2082,7 @@ Public Class Honorartafel
                                 If ShowMessages Then
                                     MsgBox(MsgText, MsgBoxStyle.Critical, My.Resources.MsgProgrammDialog)
                                 End If
-                                mEingangsangabe = ""
+                                mEingangsangabe = 0
                             End If
                         Case 2
                             If HOAIUnterschritten Then
@@ -2090,7 +2090,7 @@ Public Class Honorartafel
                                 If ShowMessages Then
                                     MsgBox(MsgText, MsgBoxStyle.Critical, My.Resources.MsgProgrammDialog)
                                 End If
-                                mEingangsangabe = ""
+                                mEingangsangabe = 0
                             End If
                         Case 3
                             If HOAIUeberschritten Then
@@ -2098,7 +2098,7 @@ Public Class Honorartafel
                                 If ShowMessages Then
                                     MsgBox(MsgText, MsgBoxStyle.Critical, My.Resources.MsgProgrammDialog)
                                 End If
-                                mEingangsangabe = ""
+                                mEingangsangabe = 0
                             End If
 
                     End Select
@@ -2111,7 +2111,7 @@ Public Class Honorartafel
                                 If ShowMessages Then
                                     MsgBox(MsgText, MsgBoxStyle.Critical, My.Resources.MsgProgrammDialog)
                                 End If
-                                mEingangsangabe = ""
+                                mEingangsangabe = 0
                             End If
                         Case 2
                             If HOAIUnterschritten Then
@@ -2119,7 +2119,7 @@ Public Class Honorartafel
                                 If ShowMessages Then
                                     MsgBox(MsgText, MsgBoxStyle.Critical, My.Resources.MsgProgrammDialog)
                                 End If
-                                mEingangsangabe = ""
+                                mEingangsangabe = 0
                             End If
                         Case 3
                             If HOAIUeberschritten Then
@@ -2127,7 +2127,7 @@ Public Class Honorartafel
                                 If ShowMessages Then
                                     MsgBox(MsgText, MsgBoxStyle.Critical, My.Resources.MsgProgrammDialog)
                                 End If
-                                mEingangsangabe = ""
+                                mEingangsangabe = 0
                             End If
 
                     End Select
@@ -2139,7 +2139,7 @@ Public Class Honorartafel
                                 If ShowMessages Then
                                     MsgBox(MsgText, MsgBoxStyle.Critical, My.Resources.MsgProgrammDialog)
                                 End If
-                                mEingangsangabe = ""
+                                mEingangsangabe = 0
                             End If
                         Case 2
                             If HOAIUnterschritten Then
@@ -2147,7 +2147,7 @@ Public Class Honorartafel
                                 If ShowMessages Then
                                     MsgBox(MsgText, MsgBoxStyle.Critical, My.Resources.MsgProgrammDialog)
                                 End If
-                                mEingangsangabe = ""
+                                mEingangsangabe = 0
                             End If
                         Case 3
                             If HOAIUeberschritten Then
@@ -2155,7 +2155,7 @@ Public Class Honorartafel
                                 If ShowMessages Then
                                     MsgBox(MsgText, MsgBoxStyle.Critical, My.Resources.MsgProgrammDialog)
                                 End If
-                                mEingangsangabe = ""
+                                mEingangsangabe = 0
                             End If
 
                     End Select
@@ -2168,7 +2168,7 @@ Public Class Honorartafel
                                 If ShowMessages Then
                                     MsgBox(MsgText, MsgBoxStyle.Critical, My.Resources.MsgProgrammDialog)
                                 End If
-                                mEingangsangabe = ""
+                                mEingangsangabe = 0
                             End If
                         Case 2
                             If HOAIUnterschritten Then
@@ -2176,7 +2176,7 @@ Public Class Honorartafel
                                 If ShowMessages Then
                                     MsgBox(MsgText, MsgBoxStyle.Critical, My.Resources.MsgProgrammDialog)
                                 End If
-                                mEingangsangabe = ""
+                                mEingangsangabe = 0
                             End If
                         Case 3
                             If HOAIUeberschritten Then
@@ -2184,7 +2184,7 @@ Public Class Honorartafel
                                 If ShowMessages Then
                                     MsgBox(MsgText, MsgBoxStyle.Critical, My.Resources.MsgProgrammDialog)
                                 End If
-                                mEingangsangabe = ""
+                                mEingangsangabe = 0
                             End If
                     End Select
                 Case 4 ' Für HOAI91
@@ -2195,7 +2195,7 @@ Public Class Honorartafel
                                 If ShowMessages Then
                                     MsgBox(MsgText, MsgBoxStyle.Critical, My.Resources.MsgProgrammDialog)
                                 End If
-                                mEingangsangabe = ""
+                                mEingangsangabe = 0
                             End If
                         Case 2
                             If HOAIUnterschritten Then
@@ -2203,7 +2203,7 @@ Public Class Honorartafel
                                 If ShowMessages Then
                                     MsgBox(MsgText, MsgBoxStyle.Critical, My.Resources.MsgProgrammDialog)
                                 End If
-                                mEingangsangabe = ""
+                                mEingangsangabe = 0
                             End If
                         Case 3
                             If HOAIUeberschritten Then
@@ -2211,7 +2211,7 @@ Public Class Honorartafel
                                 If ShowMessages Then
                                     MsgBox(MsgText, MsgBoxStyle.Critical, My.Resources.MsgProgrammDialog)
                                 End If
-                                mEingangsangabe = ""
+                                mEingangsangabe = 0
                             End If
 
                     End Select

@@ -325,7 +325,7 @@ Public Class LicenseManager
 
     Public Property XlaProxy() As String
 
-    Public Property XlaPort() As Int16
+    Public Property XlaPort() As Integer
 
     Public Property XlaUseProxyRegistration() As Boolean
 

@@ -8,7 +8,7 @@ Public Class XLASettings
 
     Public Property XlaProxy() As String
 
-    Public Property XlaPort() As Int16
+    Public Property XlaPort() As Integer
 
     Public Property XlaUseProxyRegistration() As Boolean
 
