@@ -32,7 +32,7 @@ Public Class AddInLinkerTests
         End If
         Using Key = Profile.CreateSubKey("hoai-test-a\" & Optionen)
             Key.SetValue("OPEN", "/anderes/addin.xlam")
-            Key.SetValue("OPEN1", "/noch/eins.xlam")
+            Key.SetValue("OPEN2", "/noch/eins.xlam")
         End Using
         Profile.CreateSubKey("hoai-test-b\Software").Close()
     End Sub
@@ -97,13 +97,15 @@ Public Class AddInLinkerTests
     End Sub
 
     <Fact>
-    Public Sub Activate_CopiesTheWorkbookAndWritesTheNextOpenEntry_ThenDeactivateRemovesThem()
+    Public Sub Activate_CopiesTheWorkbookAndWritesTheFirstFreeOpenEntry_ThenDeactivateRemovesThem()
         Starte()
         Assert.Contains("aktiviert", Klicke("cmdAktivieren").Single())
         Assert.Equal("Arbeitsmappe", IO.File.ReadAllText(Bibliothek))
         Dim Eintrag = """" & Excel.LibraryPath & "\honorarxla.xlam"""
         Assert.Equal(Eintrag, Eintraege()("OPEN"))
-        Assert.Equal(Eintrag, Eintraege("hoai-test-a")("OPEN2"))
+        ' A gap in the numbering is filled; the other add-ins' entries stay.
+        Assert.Equal(Eintrag, Eintraege("hoai-test-a")("OPEN1"))
+        Assert.Equal("/noch/eins.xlam", Eintraege("hoai-test-a")("OPEN2"))
         Assert.Null(Profile.OpenSubKey("hoai-test-b\" & Optionen))
         Assert.Equal("OK", Text("txtAktiviert"))
         Assert.Contains("stehen in Excel zur Verfügung", Text("txtFunktionen"))
@@ -119,7 +121,9 @@ Public Class AddInLinkerTests
 
         Assert.Contains("deaktiviert", Klicke("cmdDeaktivieren").Single())
         Assert.Empty(Eintraege())
+        ' The entries after the removed one move up, so that Excel still reaches them.
         Assert.Equal({"OPEN", "OPEN1"}, Eintraege("hoai-test-a").Keys.OrderBy(Function(n) n).ToArray())
+        Assert.Equal("/noch/eins.xlam", Eintraege("hoai-test-a")("OPEN1"))
         Starte()
         Assert.Equal("AddIn ist nicht aktiviert", Text("txtAktiviert"))
         Assert.True(Ctl(Of Button)(Linker, "cmdAktivieren").Enabled)

@@ -344,18 +344,12 @@ Public Class FrmAddInLinker
 
                         If found = False Then
                             AddInValue = 0
-                            ' Excel reads auto-load entries named OPEN, OPEN1, OPEN2, and so on.
-                            ' Existing entries are counted to pick the next name. For example,
-                            ' OPEN and OPEN1 present give a count of 2, so OPEN2 is written.
-                            For Each value In regKey1.GetValueNames() 'Ermitteln wieviele AddIns bereits eingebunden sind
-                                ' Names shorter than four characters are skipped so that
-                                ' Substring(0, 4) cannot throw.
-                                If Len(value.ToString) > 3 Then
-                                    If value.Substring(0, 4).ToString = "OPEN" Then
-                                        AddInValue = AddInValue + 1
-                                    End If
-                                End If
-                            Next
+                            ' Excel reads auto-load entries named OPEN, OPEN1, OPEN2, and so on, up
+                            ' to the first missing name. The first free name is taken, so another
+                            ' add-in's entry is never overwritten: OPEN and OPEN2 present give OPEN1.
+                            Do While regKey1.GetValue(If(AddInValue = 0, "OPEN", "OPEN" & AddInValue)) IsNot Nothing 'Ermitteln wieviele AddIns bereits eingebunden sind
+                                AddInValue = AddInValue + 1
+                            Loop
                             If AddInValue = 0 Then  'Key 'OPEN' mit Pfadangabe des XLA-Files setzen
                                 ' The quotes are stored as part of the value, so a path with
                                 ' spaces stays one entry.
@@ -363,8 +357,8 @@ Public Class FrmAddInLinker
                             Else 'Key 'OPEN#' mit Pfadangabe des XLA-Files setzen
                                 regKey1.SetValue("OPEN" & AddInValue, """" & LibraryPath & "\honorarxla.xlam""")
                             End If
-                            regKey1.Close()
                         End If
+                        regKey1.Close()
                     End If
 
                 Next
@@ -419,6 +413,18 @@ Public Class FrmAddInLinker
                             End If
                         Next value
 
+                        ' Excel stops at the first missing name, so the entries after a removed one
+                        ' move up to close the gap.
+                        Dim Frei As Integer = 0
+                        For Nummer As Integer = 0 To regKey1.ValueCount
+                            Dim Eintrag As Object = regKey1.GetValue(If(Nummer = 0, "OPEN", "OPEN" & Nummer))
+                            If Eintrag IsNot Nothing Then
+                                regKey1.DeleteValue(If(Nummer = 0, "OPEN", "OPEN" & Nummer))
+                                regKey1.SetValue(If(Frei = 0, "OPEN", "OPEN" & Frei), Eintrag)
+                                Frei = Frei + 1
+                            End If
+                        Next
+                        regKey1.Close()
                     End If
                 Next subKey
                 regKey.Close()
