@@ -127,6 +127,10 @@ Public Class LicenceDialogTests
         Ctl(Of Button)("BtnProxy").PerformClick()
         Assert.True(Dialog.IdWebP.XlaUseProxy)
         Assert.False(Dialog.IdWebP.XlaUseProxyRegistration)
+        ' A port that is no number saves as 8080, as an empty one does.
+        Ctl(Of TextBox)("txtProxyPort").Text = "ab"
+        Ctl(Of Button)("BtnProxy").PerformClick()
+        Assert.Equal(8080, Dialog.IdWebP.XlaPort)
         Ctl(Of TextBox)("txtProxyPort").Text = ""
         Ctl(Of Button)("BtnProxy").PerformClick()
         Assert.False(Dialog.IdWebP.XlaUseProxy)

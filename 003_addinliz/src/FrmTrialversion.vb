@@ -405,12 +405,12 @@ Public Class FrmTrialversion
                 IdWebP.XlaProxyUserName = ""
                 IdWebP.XlaProxyPassword = ""
         End Select
-        If txtProxyPort.Text <> "" Then
+        If Short.TryParse(Trim(txtProxyPort.Text), Nothing) Then
             ' The port field allows at most 4 characters, so the largest value is 9999, which fits
             ' an Int16.
             IdWebP.XlaPort = Convert.ToInt16(Trim(txtProxyPort.Text))
         Else
-            ' An empty port field saves as 8080.
+            ' An empty port field, or one that holds no number, saves as 8080.
             IdWebP.XlaPort = 8080
         End If
         IdWebP.SaveSettings()
