@@ -347,7 +347,7 @@ Public Class FrmAddInLinker
                             ' Excel reads auto-load entries named OPEN, OPEN1, OPEN2, and so on, up
                             ' to the first missing name. The first free name is taken, so another
                             ' add-in's entry is never overwritten: OPEN and OPEN2 present give OPEN1.
-                            Do While regKey1.GetValue(If(AddInValue = 0, "OPEN", "OPEN" & AddInValue)) IsNot Nothing 'Ermitteln wieviele AddIns bereits eingebunden sind
+                            Do While regKey1.GetValue(OpenName(AddInValue)) IsNot Nothing 'Ermitteln wieviele AddIns bereits eingebunden sind
                                 AddInValue = AddInValue + 1
                             Loop
                             If AddInValue = 0 Then  'Key 'OPEN' mit Pfadangabe des XLA-Files setzen
@@ -384,6 +384,13 @@ Public Class FrmAddInLinker
 
     End Sub
 
+    ''' <summary>
+    ''' The name of Excel's auto-load entry number Nummer: OPEN, OPEN1, OPEN2, and so on.
+    ''' </summary>
+    Private Shared Function OpenName(Nummer As Integer) As String
+        Return If(Nummer = 0, "OPEN", "OPEN" & Nummer)
+    End Function
+
     Public Sub UnInstall(Optional ByVal Flag As Integer = 0)
 
         Dim regKey As RegistryKey
@@ -417,10 +424,10 @@ Public Class FrmAddInLinker
                         ' move up to close the gap.
                         Dim Frei As Integer = 0
                         For Nummer As Integer = 0 To regKey1.ValueCount
-                            Dim Eintrag As Object = regKey1.GetValue(If(Nummer = 0, "OPEN", "OPEN" & Nummer))
+                            Dim Eintrag As Object = regKey1.GetValue(OpenName(Nummer))
                             If Eintrag IsNot Nothing Then
-                                regKey1.DeleteValue(If(Nummer = 0, "OPEN", "OPEN" & Nummer))
-                                regKey1.SetValue(If(Frei = 0, "OPEN", "OPEN" & Frei), Eintrag)
+                                regKey1.DeleteValue(OpenName(Nummer))
+                                regKey1.SetValue(OpenName(Frei), Eintrag)
                                 Frei = Frei + 1
                             End If
                         Next
