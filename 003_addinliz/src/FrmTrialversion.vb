@@ -405,10 +405,11 @@ Public Class FrmTrialversion
                 IdWebP.XlaProxyUserName = ""
                 IdWebP.XlaProxyPassword = ""
         End Select
-        If Short.TryParse(Trim(txtProxyPort.Text), Nothing) Then
+        Dim Port As Short
+        If Short.TryParse(Trim(txtProxyPort.Text), Port) Then
             ' The port field allows at most 4 characters, so the largest value is 9999, which fits
             ' an Int16.
-            IdWebP.XlaPort = Convert.ToInt16(Trim(txtProxyPort.Text))
+            IdWebP.XlaPort = Port
         Else
             ' An empty port field, or one that holds no number, saves as 8080.
             IdWebP.XlaPort = 8080
