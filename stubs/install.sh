@@ -9,7 +9,7 @@ set -euo pipefail
 cd "$(dirname "$0")/.."
 target="$(realpath -m "${1:-/opt/MelraRo/HOAI-HonorarXLA}")/"
 mkdir -p "$target"
-cp 003_addinliz/src/bin/Debug/net48/*.dll 003_addinliz/src/bin/Debug/net48/addinliz.exe* "$target"
+cp addinliz/bin/Debug/net48/*.dll addinliz/bin/Debug/net48/addinliz.exe* "$target"
 [ -e "${target}honorarXLA.xlam" ] || : > "${target}honorarXLA.xlam"
 csharp -e "using (var k = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@\"SOFTWARE\\MelraRo\\HOAI-HonorarXLA 4.0\")) k.SetValue(\"AddInUserPath\", \"$target\");"
 mkdir -p ~/.mono/registry/CurrentUser /etc/mono/registry/Users
