@@ -37,7 +37,6 @@ Public Class FrmTrialversion
 
 
     Private Sub FrmTrialversion_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim IsLazy As Boolean = True
         Dim regpath As String
         regpath = "Identities\{7915E848-714F-415f-A3B0-344EEB0ECE37}"
         Dim WinReg As RegistryKey = Registry.CurrentUser.OpenSubKey(regpath, True)
@@ -122,8 +121,7 @@ Public Class FrmTrialversion
                 ChkProxyAnmeldung.Enabled = False
                 txtProxyUserName.Enabled = False
                 txtProxyPassword.Enabled = False
-            ' IsLazy is always True, so this case matches a checked box.
-            Case IsLazy
+            Case True
                 txtProxyIP.Enabled = True
                 txtProxyPort.Enabled = True
                 ChkProxyAnmeldung.Enabled = True
@@ -133,7 +131,7 @@ Public Class FrmTrialversion
                         txtProxyPassword.Enabled = False
                         LblUser.Enabled = False
                         LblPasswort.Enabled = False
-                    Case IsLazy
+                    Case True
                         txtProxyUserName.Enabled = True
                         txtProxyPassword.Enabled = True
                         LblUser.Enabled = True
@@ -283,7 +281,6 @@ Public Class FrmTrialversion
     Private Sub ChkProxyserver_CheckedChanged(sender As Object, e As EventArgs) Handles chkProxyserver.CheckedChanged
         ' Unlike the Load handler, this only switches the input fields. The user and password
         ' labels follow ChkProxyAnmeldung alone.
-        Const IsLazy As Boolean = True
         Select Case chkProxyserver.Checked
             Case False
                 txtProxyIP.Enabled = False
@@ -291,7 +288,7 @@ Public Class FrmTrialversion
                 ChkProxyAnmeldung.Enabled = False
                 txtProxyUserName.Enabled = False
                 txtProxyPassword.Enabled = False
-            Case IsLazy
+            Case True
                 txtProxyIP.Enabled = True
                 txtProxyPort.Enabled = True
                 ChkProxyAnmeldung.Enabled = True
@@ -299,7 +296,7 @@ Public Class FrmTrialversion
                     Case False
                         txtProxyUserName.Enabled = False
                         txtProxyPassword.Enabled = False
-                    Case IsLazy
+                    Case True
                         txtProxyUserName.Enabled = True
                         txtProxyPassword.Enabled = True
                 End Select
@@ -308,14 +305,13 @@ Public Class FrmTrialversion
     End Sub
 
     Private Sub ChkProxyAnmeldung_CheckedChanged(sender As Object, e As EventArgs) Handles ChkProxyAnmeldung.CheckedChanged
-        Const IsLazy As Boolean = True
         Select Case ChkProxyAnmeldung.Checked
             Case False
                 txtProxyUserName.Enabled = False
                 txtProxyPassword.Enabled = False
                 LblUser.Enabled = False
                 LblPasswort.Enabled = False
-            Case IsLazy
+            Case True
                 txtProxyUserName.Enabled = True
                 txtProxyPassword.Enabled = True
                 LblUser.Enabled = True
@@ -363,41 +359,34 @@ Public Class FrmTrialversion
     ''' off.
     ''' </summary>
     Private Sub ProxyUebernehmen()
-        Const IsLazy As Boolean = True
-        Select Case (chkProxyserver.Checked)
+        Select Case chkProxyserver.Checked
             Case True
-                Select Case IsLazy
-                    Case True
-                        IdWebP.XlaProxy = Trim(CStr(txtProxyIP.Text))
-                        If ((Trim(CStr(txtProxyIP.Text))) <> "") And ((Trim(CStr(txtProxyPort.Text))) <> "") Then
-                            IdWebP.XlaUseProxy = chkProxyserver.Checked
-                            Select Case ChkProxyAnmeldung.Checked
-                                Case True
-                                    Select Case IsLazy
-                                        Case True
-                                            If ((Trim(CStr(txtProxyUserName.Text))) <> "") And ((Trim(CStr(txtProxyPassword.Text))) <> "") Then
-                                                IdWebP.XlaUseProxyRegistration = ChkProxyAnmeldung.Checked
-                                            Else
-                                                IdWebP.XlaUseProxyRegistration = False
-                                                IdWebP.XlaProxyUserName = ""
-                                                IdWebP.XlaProxyPassword = ""
-                                            End If
-                                    End Select
-                                Case Else
-                                    IdWebP.XlaUseProxyRegistration = ChkProxyAnmeldung.Checked
-                                    IdWebP.XlaProxyUserName = ""
-                                    IdWebP.XlaProxyPassword = ""
-                            End Select
-                            IdWebP.XlaProxyUserName = Trim(CStr(txtProxyUserName.Text))
-                            IdWebP.XlaProxyPassword = Trim(CStr(txtProxyPassword.Text))
-                        Else
-                            IdWebP.XlaUseProxy = False
-                            IdWebP.XlaUseProxyRegistration = False
-                            IdWebP.XlaProxy = ""
+                IdWebP.XlaProxy = Trim(txtProxyIP.Text)
+                If Trim(txtProxyIP.Text) <> "" And Trim(txtProxyPort.Text) <> "" Then
+                    IdWebP.XlaUseProxy = chkProxyserver.Checked
+                    Select Case ChkProxyAnmeldung.Checked
+                        Case True
+                            If Trim(txtProxyUserName.Text) <> "" And Trim(txtProxyPassword.Text) <> "" Then
+                                IdWebP.XlaUseProxyRegistration = ChkProxyAnmeldung.Checked
+                            Else
+                                IdWebP.XlaUseProxyRegistration = False
+                                IdWebP.XlaProxyUserName = ""
+                                IdWebP.XlaProxyPassword = ""
+                            End If
+                        Case Else
+                            IdWebP.XlaUseProxyRegistration = ChkProxyAnmeldung.Checked
                             IdWebP.XlaProxyUserName = ""
                             IdWebP.XlaProxyPassword = ""
-                        End If
-                End Select
+                    End Select
+                    IdWebP.XlaProxyUserName = Trim(txtProxyUserName.Text)
+                    IdWebP.XlaProxyPassword = Trim(txtProxyPassword.Text)
+                Else
+                    IdWebP.XlaUseProxy = False
+                    IdWebP.XlaUseProxyRegistration = False
+                    IdWebP.XlaProxy = ""
+                    IdWebP.XlaProxyUserName = ""
+                    IdWebP.XlaProxyPassword = ""
+                End If
             Case False
                 IdWebP.XlaProxy = ""
                 IdWebP.XlaUseProxy = chkProxyserver.Checked
