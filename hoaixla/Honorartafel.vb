@@ -887,7 +887,7 @@ Public Class Honorartafel
                 End If
                 value = 0
             End If
-            mHonorarsatz = (value)
+            mHonorarsatz = value
             DataChanged = True
         End Set
 
@@ -906,7 +906,7 @@ Public Class Honorartafel
         End Get
 
         Set(value As Short)
-            mHonorarsatzIndex = CShort(value)
+            mHonorarsatzIndex = value
 
             ' The fractions 0.3333 and 0.6666 are cut, not rounded. Between 9,000 and 12,000,
             ' index 2 yields 9,999.90 rather than 10,000. Index 7 also gives 0, while the stored
@@ -1205,13 +1205,13 @@ Public Class Honorartafel
                 ' "Ii" are rejected.
                 Select Case value
                     Case "N"
-                        Zone = CShort(0)
+                        Zone = 0
                     Case "n"
-                        Zone = CShort(0)
+                        Zone = 0
                     Case "S"
-                        Zone = CShort(1)
+                        Zone = 1
                     Case "s"
-                        Zone = CShort(1)
+                        Zone = 1
                     Case Else
                         If ShowMessages Then
                             MsgBox("Die Angegebene Honorarzone ist ungültig." & vbCrLf & "Geben Sie bitte N für Normalstufe oder S für Schwierigkeitsstufe an", MsgBoxStyle.Exclamation, "HOAI-HonorarXLAM")
