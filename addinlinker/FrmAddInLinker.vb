@@ -7,7 +7,6 @@ Imports Microsoft.Win32
 ''' </summary>
 Public Class FrmAddInLinker
 
-    Private MSG As DialogResult
     ''' <summary>
     ''' This is used as the text of the third tab.
     ''' </summary>
@@ -184,7 +183,6 @@ Public Class FrmAddInLinker
     End Sub
 
     Private Sub CmdOK_Click(sender As Object, e As EventArgs) Handles cmdOK.Click
-        Dim Bedingung As Boolean = True
         Dim regPath As String = "Software\VB and VBA Program Settings\IdHOAIxlam"
 
         Try
@@ -194,28 +192,27 @@ Public Class FrmAddInLinker
             If key Is Nothing Then
                 Dim key1 As RegistryKey = Registry.CurrentUser.CreateSubKey(regPath, True)
                 Select Case chkMenubandOnOff.Checked
-                    ' Bedingung is True, so this case matches a checked box. The values are stored
-                    ' as 1 or 0 and read back as Boolean in LoadSettings.
-                    Case Bedingung
+                    ' The values are stored as 1 or 0 and read back as Boolean in LoadSettings.
+                    Case True
                         key1.SetValue("ShowRibbon", 1)
                     Case Else
                         key1.SetValue("ShowRibbon", 0)
                 End Select
                 Select Case chkFunktionsmeldungenOff.Checked
-                    Case Bedingung
+                    Case True
                         key1.SetValue("HideMessages", 1)
                     Case Else
                         key1.SetValue("HideMessages", 0)
                 End Select
             Else
                 Select Case chkMenubandOnOff.Checked
-                    Case Bedingung
+                    Case True
                         key.SetValue("ShowRibbon", 1)
                     Case Else
                         key.SetValue("ShowRibbon", 0)
                 End Select
                 Select Case chkFunktionsmeldungenOff.Checked
-                    Case Bedingung
+                    Case True
                         key.SetValue("HideMessages", 1)
                     Case Else
                         key.SetValue("HideMessages", 0)
@@ -327,7 +324,7 @@ Public Class FrmAddInLinker
 
                     ' Version is the Excel version string read in LoadSettings. It must be set
                     ' before this runs, or no profile key is found.
-                    regKey1 = regKey.OpenSubKey(subKey.ToString & "\SOFTWARE\Microsoft\Office\" & Version & "\Excel\Options", True)
+                    regKey1 = regKey.OpenSubKey(subKey & "\SOFTWARE\Microsoft\Office\" & Version & "\Excel\Options", True)
 
                     If regKey1 IsNot Nothing Then
                         'die schon geöffneten AddIns ermitteln
@@ -372,14 +369,14 @@ Public Class FrmAddInLinker
             If Flag = 1 Then
                 ' A new topmost form is used as owner so the box appears in front of other
                 ' windows.
-                mSG = MessageBox.Show(New Form With {.TopMost = True}, "Das Add-In wurde aktiviert. Bitte starten Sie Excel neu.", My.Resources.MsgAddInLinker, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show(New Form With {.TopMost = True}, "Das Add-In wurde aktiviert. Bitte starten Sie Excel neu.", My.Resources.MsgAddInLinker, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else
-                mSG = MessageBox.Show(New Form With {.TopMost = True}, "Das Add-In wurde erfolgreich eingebunden. Schließen Sie bitte ggf. noch offenen Excel-Instanzen und starten Sie Excel neu.", My.Resources.MsgAddInLinker, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show(New Form With {.TopMost = True}, "Das Add-In wurde erfolgreich eingebunden. Schließen Sie bitte ggf. noch offenen Excel-Instanzen und starten Sie Excel neu.", My.Resources.MsgAddInLinker, MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
             ProgressBar1.Value = 0
 
         Catch ex As Exception
-            mSG = MessageBox.Show(New Form With {.TopMost = True}, "Fehler beim aktivieren des Add-In. " & ex.Message, My.Resources.MsgAddInLinker, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(New Form With {.TopMost = True}, "Fehler beim aktivieren des Add-In. " & ex.Message, My.Resources.MsgAddInLinker, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
@@ -406,7 +403,7 @@ Public Class FrmAddInLinker
 
                 ' Alle entfernen
                 For Each subKey In regKey.GetSubKeyNames()
-                    regKey1 = regKey.OpenSubKey(subKey.ToString & "\SOFTWARE\Microsoft\Office\" & Version & "\Excel\Options", True)
+                    regKey1 = regKey.OpenSubKey(subKey & "\SOFTWARE\Microsoft\Office\" & Version & "\Excel\Options", True)
 
                     If regKey1 IsNot Nothing Then
 
@@ -442,14 +439,14 @@ Public Class FrmAddInLinker
             ReloadFormTexte()
             ProgressBar1.Value = 3
             If Flag = 1 Then
-                mSG = MessageBox.Show(New Form With {.TopMost = True}, "Das Add-In wurde deaktiviert. Bitte starten Sie Excel neu.", My.Resources.MsgAddInLinker, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show(New Form With {.TopMost = True}, "Das Add-In wurde deaktiviert. Bitte starten Sie Excel neu.", My.Resources.MsgAddInLinker, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else
-                mSG = MessageBox.Show(New Form With {.TopMost = True}, "Das Add-In wurde deaktiviert. Bitte starten Sie Excel neu.", My.Resources.MsgAddInLinker, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show(New Form With {.TopMost = True}, "Das Add-In wurde deaktiviert. Bitte starten Sie Excel neu.", My.Resources.MsgAddInLinker, MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
             ProgressBar1.Value = 0
 
         Catch ex As Exception
-            mSG = MessageBox.Show(New Form With {.TopMost = True}, "Fehler beim deaktivieren des Add-In. " & ex.Message, My.Resources.MsgAddInLinker, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(New Form With {.TopMost = True}, "Fehler beim deaktivieren des Add-In. " & ex.Message, My.Resources.MsgAddInLinker, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
@@ -529,7 +526,7 @@ Public Class FrmAddInLinker
             End If
 
         Catch ex As Exception
-            mSG = MessageBox.Show(New Form With {.TopMost = True}, "Fehler beim Lesen der Einstellungen. " & ex.Message, My.Resources.MsgAddInLinker, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(New Form With {.TopMost = True}, "Fehler beim Lesen der Einstellungen. " & ex.Message, My.Resources.MsgAddInLinker, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
