@@ -15,7 +15,7 @@ Public Class FrmAddInLinker
     Private mVersion As String
     Private mLibraryPath As String
     Private mStartUpPath As String
-    Private mXLSTARTPath As String
+    Private mProgramLibraryPath As String
     Private mSSourcePath As String
     Private mSSourceFilePath As String
     Private mShowMenuBand As Boolean
@@ -64,12 +64,12 @@ Public Class FrmAddInLinker
             mSSourceFilePath = value
         End Set
     End Property
-    Public Property XLSTARTPath As String
+    Public Property ProgramLibraryPath As String
         Get
-            Return mXLSTARTPath
+            Return mProgramLibraryPath
         End Get
         Set(value As String)
-            mXLSTARTPath = value
+            mProgramLibraryPath = value
         End Set
     End Property
     Public Property StatusXLA As Boolean
@@ -458,18 +458,18 @@ Public Class FrmAddInLinker
             Dim regKey1 As RegistryKey
             Dim value As String
 
-            Dim app2 As New Microsoft.Office.Interop.Excel.Application
+            Dim ExcelApp As New Microsoft.Office.Interop.Excel.Application
 
-            With app2
+            With ExcelApp
                 Version = .Version
                 LibraryPath = .LibraryPath
                 StartUpPath = .StartupPath
                 ' StatusLIB is derived from this folder under the Excel program path, not from
                 ' LibraryPath, which Install copies into.
-                XLSTARTPath = .Application.Path + .PathSeparator + "Library"
+                ProgramLibraryPath = .Application.Path + .PathSeparator + "Library"
             End With
             ' Quit ends the Excel instance started only to read its version and paths.
-            app2.Quit()
+            ExcelApp.Quit()
             'Get Source-Pfad
             If Registry.LocalMachine.OpenSubKey("Software\MelraRo\HOAI-HonorarXLA 4.0", False) IsNot Nothing Then
                 SSourcePath = Registry.LocalMachine.OpenSubKey("Software\MelraRo\HOAI-HonorarXLA 4.0", False).GetValue("AddInUserPath")
@@ -499,9 +499,9 @@ Public Class FrmAddInLinker
             If File.Exists(SSourceFilePath) Then
                 StatusXLA = True
             End If
-            'Get XLStart-Pfad + AddIn Status
+            'Get Library-Pfad + AddIn Status
 
-            If File.Exists(XLSTARTPath & "\honorarXLA.xlam") Then
+            If File.Exists(ProgramLibraryPath & "\honorarXLA.xlam") Then
                 StatusLIB = True
             End If
 
